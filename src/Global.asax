@@ -1,0 +1,1 @@
+<%@ Application Inherits="WebApplication_V2F.Global" %>
