@@ -42,18 +42,19 @@ Public Class WebForm1
 	End Sub
 
 	Private Sub ButtonUpload_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonUpload.Click
-		' PostedFile is Nothing when no file field was posted; each upload is saved under the same
-		' name, replacing the last.
-		If Not (File1.PostedFile Is Nothing) Then
+		' PostedFile is Nothing when no file field was posted, and empty when no file was chosen; each
+		' upload is saved under the same name, replacing the last.
+		If Not (File1.PostedFile Is Nothing) AndAlso File1.PostedFile.ContentLength > 0 Then
 			File1.PostedFile.SaveAs(Server.MapPath("./upload/") & g_strVideoFileName)
 		End If
 	End Sub
 
 	Private Sub ButtonConvert_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonConvert.Click
-		Dim p As New System.Diagnostics.Process
+		Dim p As System.Diagnostics.Process
 		' Both paths are quoted so spaces in the mapped folder stay one argument. Start returns
 		' once the converter launches, so the animation may not exist yet.
-		p.Start(g_strV2FPath, "-FileIn """ & Server.MapPath("./upload/") & g_strVideoFileName & """" & " -FileOut " & """" & Server.MapPath("./upload/") & g_strFlashFileName & """")
+		p = System.Diagnostics.Process.Start(g_strV2FPath, "-FileIn """ & Server.MapPath("./upload/") & g_strVideoFileName & """" & " -FileOut " & """" & Server.MapPath("./upload/") & g_strFlashFileName & """")
+		p.Dispose()
 	End Sub
 
 	Private Sub ButtonRemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonRemove.Click

@@ -29,7 +29,12 @@ Public Class Site
 			form.Add(New StringContent(Regex.Match(page, "id=""" & name & """ value=""([^""]*)").Groups(1).Value), name)
 		Next
 		form.Add(New StringContent(button), button)
-		If file IsNot Nothing Then form.Add(New ByteArrayContent(file), "File1", "video.avi")
+		' An empty file is posted as a browser posts a file field with no file chosen.
+		If file IsNot Nothing Then
+			Dim part As New ByteArrayContent(file)
+			part.Headers.Add("Content-Disposition", "form-data; name=""File1""; filename=""" & If(file.Length = 0, "", "video.avi") & """")
+			form.Add(part)
+		End If
 		Return client.PostAsync("WebForm1.aspx", form).Result.StatusCode
 	End Function
 

@@ -24,6 +24,14 @@ Public Class WebForm1Tests
 	End Sub
 
 	<Fact>
+	Public Sub UploadWithNoFileChosenKeepsTheVideo()
+		Dim bytes As Byte() = {1, 2, 3}
+		site.Post("ButtonUpload", bytes)
+		Assert.Equal(200, site.Post("ButtonUpload", {}))
+		Assert.Equal(bytes, File.ReadAllBytes(avi))
+	End Sub
+
+	<Fact>
 	Public Sub ConvertWritesAnSwfAnimation()
 		Dim video = Path.Combine(Path.GetTempPath(), "testsrc.avi")
 		Process.Start("ffmpeg", "-v error -y -f lavfi -i testsrc=duration=1:size=160x120:rate=10 """ & video & """").WaitForExit()
